@@ -76,10 +76,11 @@ Public Class Organizations
         treOrganizationClinics.ValueMember = "ID"
         treOrganizationClinics.DataSource = _presenter.GetTreeViewSource(True)
 
-        'read only set only if there are no records in base content
+        'writable while it is bound to the first record's clinics, then locked for browsing
         If _presenter.Data.FilteredList.Count > 0 Then
             treOrganizationClinics.ReadOnly = False
             treOrganizationClinics.BindData(_presenter.Data.FilteredList(0).cClinicOrganizationList, "Cln_ID")
+            treOrganizationClinics.ReadOnly = True
         Else
             treOrganizationClinics.ReadOnly = True
         End If

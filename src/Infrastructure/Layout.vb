@@ -161,8 +161,8 @@ Namespace Global.TALMEBEX.Infrastructure.Layout
 #Region " Button Events "
         'The form's hook runs first, then the new record is added
         Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAdd.Click
+            _bindingSource.AllowNew = True  'before the form's hook: Mono resets the list here
             RaiseEvent AddClick(Me, e)
-            _bindingSource.AllowNew = True
             Dim item As Object = _bindingSource.AddNew()
             _bindingSource.Position = _bindingSource.IndexOf(item)  'Mono's AddNew leaves the position behind
         End Sub
