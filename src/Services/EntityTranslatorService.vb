@@ -57,7 +57,9 @@ Namespace Global.TALMEBEX.Infrastructure.Interface.Services
             Return item
         End Function
 
+        'Only new, changed or deleted rows travel to the server
         Private Sub AddRow(ByVal table As DataTable, ByVal item As Object, ByVal isNew As Boolean, ByVal isChanged As Boolean, ByVal isDeleted As Boolean)
+            If Not (isNew OrElse isChanged OrElse isDeleted) Then Return
             Dim row As DataRow = table.NewRow()
             For Each column As DataColumn In table.Columns
                 row(column) = If(item.GetType().GetProperty(column.ColumnName).GetValue(item, Nothing), DBNull.Value)
