@@ -81,10 +81,6 @@ Namespace Microsoft.Practices.CompositeUI
             _workItem.EventBroker.Unregister(item)
         End Sub
 
-        Public Function Contains(item As Object) As Boolean
-            Return _items.Contains(item)
-        End Function
-
         Private Function Build(type As Type) As Object
             ' Widest public constructor; <ServiceDependency> parameters come from Services.
             Dim ctor = type.GetConstructors().OrderByDescending(Function(c) c.GetParameters().Length).First()

@@ -7,9 +7,6 @@ Namespace Microsoft.Practices.EnterpriseLibrary.Validation
 #Region " Validation "
     ' Runs the <SelfValidation> methods of a <HasSelfValidation> type.
     Public NotInheritable Class Validation
-        Private Sub New()
-        End Sub
-
         Public Shared Function Validate(Of T)(target As T) As ValidationResults
             Dim results As New ValidationResults
             Dim type As Type = target.GetType()
@@ -36,18 +33,6 @@ Namespace Microsoft.Practices.EnterpriseLibrary.Validation
             _results.Add(result)
         End Sub
 
-        Public ReadOnly Property IsValid As Boolean
-            Get
-                Return _results.Count = 0
-            End Get
-        End Property
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _results.Count
-            End Get
-        End Property
-
         Public Function GetEnumerator() As IEnumerator(Of ValidationResult) Implements IEnumerable(Of ValidationResult).GetEnumerator
             Return _results.GetEnumerator()
         End Function
@@ -57,17 +42,13 @@ Namespace Microsoft.Practices.EnterpriseLibrary.Validation
         End Function
     End Class
 
-    ' One failure: message, validated object and key.
+    ' One failure and its message.
     Public Class ValidationResult
-        Public Sub New(message As String, target As Object, key As String)
+        Public Sub New(message As String)
             Me.Message = message
-            Me.Target = target
-            Me.Key = key
         End Sub
 
         Public ReadOnly Property Message As String
-        Public ReadOnly Property Target As Object
-        Public ReadOnly Property Key As String
     End Class
 #End Region
 

@@ -99,8 +99,8 @@ Namespace Global.TALMEBEX.Infrastructure.Interface
     Public Class WICValidationResult
         Inherits ValidationResult
 
-        Public Sub New(ByVal messageNumber As Integer, ByVal target As Object, ByVal key As String, ByVal ParamArray parameters() As Object)
-            MyBase.New(messageNumber.ToString(), target, key)
+        Public Sub New(ByVal messageNumber As Integer, ByVal ParamArray parameters() As Object)
+            MyBase.New(messageNumber.ToString())
             Me.Parameters = parameters
         End Sub
 

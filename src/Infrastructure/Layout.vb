@@ -14,9 +14,6 @@ Namespace Global.TALMEBEX.Infrastructure.Layout
         Dim lblNavigator As New Label With {.AutoSize = True, .Margin = New Padding(3, 8, 3, 0)}
         Dim _bindingSource As BindingSource
         Dim _dataMember As String = ""
-        Dim _addUsed As Boolean = True
-        Dim _editUsed As Boolean = True
-        Dim _deleteUsed As Boolean = True
 
         Public Event AddClick As EventHandler
         Public Event EditClick As EventHandler
@@ -88,32 +85,20 @@ Namespace Global.TALMEBEX.Infrastructure.Layout
         End Property
 
         'IsUsed shows the button, IsEnabled enables it
-        Public Property NavigatorAddIsUsed As Boolean
-            Get
-                Return _addUsed
-            End Get
+        Public WriteOnly Property NavigatorAddIsUsed As Boolean
             Set(ByVal value As Boolean)
-                _addUsed = value
                 btnAdd.Visible = value
             End Set
         End Property
 
-        Public Property NavigatorEditIsUsed As Boolean
-            Get
-                Return _editUsed
-            End Get
+        Public WriteOnly Property NavigatorEditIsUsed As Boolean
             Set(ByVal value As Boolean)
-                _editUsed = value
                 btnEdit.Visible = value
             End Set
         End Property
 
-        Public Property NavigatorDeleteIsUsed As Boolean
-            Get
-                Return _deleteUsed
-            End Get
+        Public WriteOnly Property NavigatorDeleteIsUsed As Boolean
             Set(ByVal value As Boolean)
-                _deleteUsed = value
                 btnDelete.Visible = value
             End Set
         End Property

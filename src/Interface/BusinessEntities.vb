@@ -279,23 +279,23 @@ Namespace Global.TALMEBEX.Organizations.Interface.BusinessEntities
         ''' </summary>
         <SelfValidation()> _
         Public Sub Validate(ByVal results As ValidationResults)
-            Required(results, Name, "Name", "Organization Name")
-            Required(results, OrganizationTypeCd, "OrganizationTypeCd", "Organization Type")
-            Required(results, WICUseCd, "WICUseCd", "Use By WIC")
+            Required(results, Name, "Organization Name")
+            Required(results, OrganizationTypeCd, "Organization Type")
+            Required(results, WICUseCd, "Use By WIC")
             If String.IsNullOrWhiteSpace(StreetAddrLine1) AndAlso String.IsNullOrWhiteSpace(POBox) Then
-                results.AddResult(New WICValidationResult(9002, Me, "StreetAddrLine1", "Address Line 1", "P.O. Box"))
+                results.AddResult(New WICValidationResult(9002, "Address Line 1", "P.O. Box"))
             End If
-            Required(results, City, "City", "City")
-            Required(results, State, "State", "State")
-            If Not ZipCode Like "#####" Then results.AddResult(New WICValidationResult(9003, Me, "ZipCode", "ZIP", 5))
-            If ZipPlus4 <> "" AndAlso Not ZipPlus4 Like "####" Then results.AddResult(New WICValidationResult(9003, Me, "ZipPlus4", "ZIP+4", 4))
-            Required(results, CountyNm, "CountyNm", "County")
+            Required(results, City, "City")
+            Required(results, State, "State")
+            If Not ZipCode Like "#####" Then results.AddResult(New WICValidationResult(9003, "ZIP", 5))
+            If ZipPlus4 <> "" AndAlso Not ZipPlus4 Like "####" Then results.AddResult(New WICValidationResult(9003, "ZIP+4", 4))
+            Required(results, CountyNm, "County")
             'A phone holding only the area code is not given yet
-            If PhoneNumber.Count(AddressOf Char.IsDigit) < 10 Then results.AddResult(New WICValidationResult(9001, Me, "PhoneNumber", "Business Phone Number"))
+            If PhoneNumber.Count(AddressOf Char.IsDigit) < 10 Then results.AddResult(New WICValidationResult(9001, "Business Phone Number"))
         End Sub
 
-        Private Sub Required(ByVal results As ValidationResults, ByVal value As String, ByVal key As String, ByVal label As String)
-            If String.IsNullOrWhiteSpace(value) Then results.AddResult(New WICValidationResult(9001, Me, key, label))
+        Private Sub Required(ByVal results As ValidationResults, ByVal value As String, ByVal label As String)
+            If String.IsNullOrWhiteSpace(value) Then results.AddResult(New WICValidationResult(9001, label))
         End Sub
 #End Region
 
