@@ -9,7 +9,7 @@ Public Class BrowseTests
             view.NavigatorControl.btnNext.PerformClick()
             Assert.Equal({"Central Health Clinic", "Health Clinic", "Outreach Partner", "15 Lamar Blvd", "mjones"},
                          {view.txtOrganizationName.Text, view.cboOrganizationType.Text, view.cboWICType.Text, view.txtAddressLineFirst.Text, view.lblModifiedUser.Text})
-            Assert.StartsWith("06/02/2026", view.lblmodifiedDate.Text)
+            Assert.Equal("06/02/2026", view.lblmodifiedDate.Text)
             Assert.Equal({"011", "013"}, view.Checked())
             Assert.True(view.txtOrganizationName.ReadOnly AndAlso view.treOrganizationClinics.ReadOnly AndAlso Not view.chkDeactivate.Enabled)
 

@@ -10,7 +10,7 @@ Public Class StartTests
             Assert.Equal("Austin Food Bank", view.baseNavigatorUserControl.cboNavigator.Text)
             Assert.Equal({"Austin Food Bank", "Food Bank", "Referral Source", "100 Congress Ave", "Austin", "Texas", "Travis", "78701", "(512) 555-0101", "(512) 555-0102", "info@austinfood.example", "jsmith"},
                          {view.txtOrganizationName.Text, view.cboOrganizationType.Text, view.cboWICType.Text, view.txtAddressLineFirst.Text, view.txtCity.Text, view.cboState.Text, view.cboCounty.Text, view.txtZip.Text, view.txtBusinessPhoneNumber.Text, view.txtBusinessFaxNumber.Text, view.txtEmail.Text, view.lblModifiedUser.Text})
-            Assert.StartsWith("07/15/2026", view.lblmodifiedDate.Text)
+            Assert.Equal("07/15/2026", view.lblmodifiedDate.Text)
             Assert.Equal({"001 - Capital Area WIC", "002 - Hill Country WIC", "003 - Coastal Bend WIC"}, view.treOrganizationClinics.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
             Assert.Equal({"011", "021"}, view.Checked())
             Assert.Equal({True, True, True, True}, {view.txtOrganizationName.ReadOnly, view.txtZip.ReadOnly, view.cboState.ReadOnly, view.treOrganizationClinics.ReadOnly})

@@ -191,6 +191,7 @@ Namespace Global.TALMEBEX.Infrastructure.Layout
         Public Property ViewName As String
 
         Public Sub New()
+            Font = New Font("Arial", 8.25!)     'the font the views' label sizes are made for
             Controls.AddRange(New System.Windows.Forms.Control() {baseNavigatorUserControl, lblHeader, txtFocus, lblmodifiedDate, lblModifiedUser})
         End Sub
 
@@ -213,6 +214,10 @@ Namespace Global.TALMEBEX.Infrastructure.Layout
             MyBase.OnLoad(e)
             SetSecurity()
             _enableValidate = True
+            For Each b As Binding In lblmodifiedDate.DataBindings
+                b.FormattingEnabled = True  'Mono's Binding constructor drops the flag, and the date its format
+                b.ReadValue()
+            Next
         End Sub
 
 #Region " Overridables "
