@@ -55,6 +55,27 @@ Public Class SaveCloseTests
     End Sub
 
     <Fact>
+    Public Sub SavingANewOrganizationInsertsItAndMakesItCurrent()
+        Dim server As New RecordingServer
+        Using shell As ShellForm = Open(server:=server)
+            Dim view As Organizations = shell.View()
+            view.NavigatorControl.btnAdd.PerformClick()
+            view.Check("011", True)
+            view.txtOrganizationName.TypeIn("Eastside Pantry")
+            view.cboOrganizationType.TypeIn("Food Bank")
+            view.cboWICType.TypeIn("Outreach Partner")
+            view.txtPOBox.TypeIn("PO Box 9")
+            view.txtBusinessPhoneNumber.TypeIn("5125550199")
+            view.txtZip.TypeIn("78701")
+            shell.mnuSave.PerformClick()
+            Assert.Equal({"Added", "Added"}, server.Sent.Single().Tables.Cast(Of DataTable)().Select(Function(t) t.Rows(0).RowState.ToString()))
+            Assert.Equal({"Austin Food Bank", "Central Health Clinic", "Eastside Pantry"}, view.Listed())
+            Assert.Equal("Eastside Pantry", view.CurrentBoundItem.Name)
+            Assert.False(view.CurrentBoundItem.isNew)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SaveSendsNothingWhenNothingChangedOrARuleIsBroken()
         Dim server As New RecordingServer
         Using shell As ShellForm = Open(server:=server)

@@ -65,9 +65,9 @@ Public Module Screen
         Next
     End Sub
 
-    'The user leaves a text box after typing: its binding writes, then Validated runs
+    'The user leaves a box after typing or picking: its binding writes, then Validated runs
     <System.Runtime.CompilerServices.Extension()> _
-    Public Sub TypeIn(ByVal box As TextBoxBase, ByVal text As String)
+    Public Sub TypeIn(ByVal box As Control, ByVal text As String)
         box.Text = text
         For Each name As String In {"OnValidating", "OnValidated"}
             Dim args As Object = If(name = "OnValidating", New System.ComponentModel.CancelEventArgs(), EventArgs.Empty)
