@@ -1,5 +1,4 @@
 Imports System.ComponentModel
-Imports System.Reflection
 Imports Microsoft.Practices.CompositeUI
 Imports Microsoft.Practices.EnterpriseLibrary.Validation
 
