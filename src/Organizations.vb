@@ -477,7 +477,11 @@ Public Class Organizations
             BindCountyLookup()
             BindStateLookup()
             ' Refreshes every bound control from the record that OnZipCodeChange may have updated.
+            ' Mono's ResetBindings raises PositionChanged although the position stays: the handler,
+            ' meant for moving to another record, would lock the tree and move the focus.
+            RemoveHandler bsOrganizations.PositionChanged, AddressOf bsOrganizations_PositionChanged
             bsOrganizations.ResetBindings(False)
+            AddHandler bsOrganizations.PositionChanged, AddressOf bsOrganizations_PositionChanged
 
             chkShowAll.Enabled = _presenter.Validate(org)
             CType(bsOrganizations.Current, cOrganization).CountyNm = org.CountyNm

@@ -48,4 +48,14 @@ Public Class ZipTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AfterALookupTheTreeStillTakesChecks()
+        Using shell As ShellForm = Open()
+            Answer("OK", "Cedar Park")
+            Dim org As cOrganization = EnterZip(shell, "78613")
+            shell.View().Check("013", True)
+            Assert.Contains(org.cClinicOrganizationList, Function(l) l.Cln_ID.ToString().EndsWith("013"))
+        End Using
+    End Sub
+
 End Class
