@@ -675,6 +675,7 @@ Protected Function CheckAndSave() As Boolean
         If bindingSource.DataMember = "FilteredList" Then
             bindingSource.ResetBindings(False)
         Else
+            bindingSource.Position = 0  'Mono pushes data at the old position into the shorter list before moving it
             bindingSource.DataMember = "FilteredList"
         End If
     End Sub

@@ -44,4 +44,25 @@ Public Class BrowseTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ShowAllOffFromAnotherClinicsOrganizationGoesToTheFirst()
+        Using shell As ShellForm = Open()
+            Dim view As Organizations = shell.View()
+            view.chkShowAll.Checked = True
+            view.NavigatorControl.btnNext.PerformClick()
+            view.NavigatorControl.btnNext.PerformClick()
+            view.chkShowAll.Checked = False
+            Assert.Equal({"Austin Food Bank", "Austin Food Bank"}, {view.CurrentBoundItem.Name, view.txtOrganizationName.Text})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheNavigatorComboFollowsARebind()
+        Using shell As ShellForm = Open()
+            Dim view As Organizations = shell.View()
+            view.chkShowAll.Checked = True
+            Assert.Equal("Austin Food Bank", view.NavigatorControl.cboNavigator.Text)
+        End Using
+    End Sub
+
 End Class

@@ -39,6 +39,8 @@ Namespace Global.TALMEBEX.Infrastructure.Layout
                 cboNavigator.DataSource = value
                 AddHandler value.DataMemberChanged, Sub() If value.DataMember <> "" Then _dataMember = value.DataMember
                 AddHandler value.CurrencyManager.MetaDataChanged, AddressOf OnListReplaced
+                'Mono's combo lets go of its selection when the list is reset, although the position stays
+                AddHandler value.ListChanged, Sub(s, e) If e.ListChangedType = System.ComponentModel.ListChangedType.Reset Then cboNavigator.SelectedIndex = value.Position
             End Set
         End Property
 
