@@ -498,6 +498,7 @@ Public Class Organizations
             'first check for additions
             For Each _localAgency As String In treOrganizationClinics.SelectedValues
                 found = False
+                _reset = False
                 For Each tmpClinicOrg In CurrentBoundItem.cClinicOrganizationList
                     ' Selected values are compared as strings against the Guid text of Cln_ID, so
                     ' they must use the same Guid formatting.
@@ -528,7 +529,8 @@ Public Class Organizations
                         If found Then
                             CurrentBoundItem.cClinicOrganizationList.Add(tmpClinicOrg)
                             CurrentBoundItem.cClinicOrganizationDeletedList.Remove(tmpClinicOrg)
-                            _reset = True
+                            ' Only a re-add of this value stands in for its new link.
+                            _reset = _reset OrElse _localAgency = tmpClinicOrg.Cln_ID.ToString
                         End If
                         X -= 1
                     End While

@@ -381,7 +381,7 @@ Public Class OrganizationsPresenter
         _updateAccess = True
         Select Case updateAccess
             Case Level.Global
-                _laListInEdit = _laservice.GetMyLocalAgencies(False, False, True)
+                _laListInEdit = _laservice.GetLocalAgencies(False, False)
             Case Level.Local
                 _laListInEdit = _laservice.GetLocalAgencies(_loginLa, False, False, True)
 
@@ -592,7 +592,6 @@ Public Class OrganizationsPresenter
         ''Mark the return value to True if successful.
         Me.CloseMyView(e)
     End Sub
-    <EventSubscription("Close", Thread:=ThreadOption.UserInterface)> _
 Protected Function CheckAndSave() As Boolean
 
         Dim saveSuccessful As Boolean = True  'Returned value for super classes.

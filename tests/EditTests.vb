@@ -54,6 +54,30 @@ Public Class EditTests
         End Using
     End Sub
 
+    'A removed clinic and a never-linked one checked in one change of the tree are both linked
+    <Fact>
+    Public Sub OneSelectionChangeRelinksARemovedClinicAndLinksANewOne()
+        Using shell As ShellForm = Open()
+            Dim view As Organizations = shell.View()
+            view.NavigatorControl.btnEdit.PerformClick()
+            Dim org As cOrganization = view.CurrentBoundItem
+            Dim linked = Function() org.cClinicOrganizationList.Select(Function(l) l.Cln_ID.ToString().Substring(33)).OrderBy(Function(v) v).ToArray()
+            view.Check("021", False)
+            CheckAtOnce(view, "011", "013", "021")
+            Assert.Equal({"011", "013", "021"}, linked())
+            view.Check("011", False)
+            CheckAtOnce(view, "011", "013", "021", "022")
+            Assert.Equal({"011", "013", "021", "022"}, linked())
+            Assert.Empty(org.cClinicOrganizationDeletedList)
+        End Using
+    End Sub
+
+    'The tree reports a single change after which exactly these clinics are checked
+    Private Sub CheckAtOnce(ByVal view As Organizations, ByVal ParamArray clinics() As String)
+        view.treOrganizationClinics.BindData(clinics.Select(Function(c) "cccccccc-0000-0000-0000-000000000" & c), "")
+        GetType(Organizations).GetMethod("treOrganizationClinics_SelectedValuesChanged", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(view, {view.treOrganizationClinics, EventArgs.Empty})
+    End Sub
+
     <Fact>
     Public Sub DeactivateDropsTheClinicsAndLocksTheFields()
         Using shell As ShellForm = Open()

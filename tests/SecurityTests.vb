@@ -16,7 +16,7 @@ Public Class SecurityTests
     <InlineData("Global", "001:011,012,013 002:021,022 003:031")>
     <InlineData("Local", "001:011,012,013 002:021,022")>
     <InlineData("Clinic", "001:011,012,013")>
-    <InlineData("NoAccess", "001:011,013 002:021,022")>
+    <InlineData("NoAccess", "001:011,013 002:021,022 003:031")>
     Public Sub TheBrowsingTreeFollowsTheViewLevel(ByVal viewLevel As String, ByVal tree As String)
         Using shell As ShellForm = Open(viewLevel:=viewLevel)
             Assert.Equal(tree, shell.View().Tree())
@@ -24,7 +24,7 @@ Public Class SecurityTests
     End Sub
 
     <Theory>
-    <InlineData("Global", "001:011,013 002:021,022")>
+    <InlineData("Global", "001:011,013 002:021,022 003:031")>
     <InlineData("Local", "001:011,013")>
     <InlineData("Clinic", "001:011")>
     Public Sub TheEditingTreeFollowsTheUpdateLevel(ByVal updateLevel As String, ByVal tree As String)
