@@ -401,16 +401,16 @@ Public Class Organizations
     End Sub
 
     'Creates the new organization record when one is added
-    Private Sub bsOtherPrograms_AddingNew(ByVal sender As Object, ByVal e As System.ComponentModel.AddingNewEventArgs) Handles bsOrganizations.AddingNew
+    Private Sub bsOrganizations_AddingNew(ByVal sender As Object, ByVal e As System.ComponentModel.AddingNewEventArgs) Handles bsOrganizations.AddingNew
 
         'new assumed true
         _deactivationAllowed = True
 
-        Dim cResource As cOrganization = _presenter.CreateOrganization   ' resource's new defaults
-        e.NewObject = CType(cResource, cOrganization)
+        Dim newOrganization As cOrganization = _presenter.CreateOrganization   ' new organization's defaults
+        e.NewObject = CType(newOrganization, cOrganization)
         ' With Show All unchecked, the new record is also appended to
         ' _presenter.Data.cOrganizationList. With Show All checked, it is not.
-        If chkShowAll.Checked = False Then _presenter.Data.cOrganizationList.Add(cResource)
+        If chkShowAll.Checked = False Then _presenter.Data.cOrganizationList.Add(newOrganization)
 
         treOrganizationClinics.ReadOnly = False
         ' Show All stays disabled during an add until a validation handler re-enables it.
@@ -496,13 +496,13 @@ Public Class Organizations
             Dim tmpClinicOrg As cClinicOrganization = New cClinicOrganization
 
             'first check for additions
-            For Each _localAgency As String In treOrganizationClinics.SelectedValues
+            For Each _clinicID As String In treOrganizationClinics.SelectedValues
                 found = False
                 _reset = False
                 For Each tmpClinicOrg In CurrentBoundItem.cClinicOrganizationList
                     ' Selected values are compared as strings against the Guid text of Cln_ID, so
                     ' they must use the same Guid formatting.
-                    If _localAgency = tmpClinicOrg.Cln_ID.ToString Then
+                    If _clinicID = tmpClinicOrg.Cln_ID.ToString Then
                         found = True
                     End If
                 Next
@@ -530,7 +530,7 @@ Public Class Organizations
                             CurrentBoundItem.cClinicOrganizationList.Add(tmpClinicOrg)
                             CurrentBoundItem.cClinicOrganizationDeletedList.Remove(tmpClinicOrg)
                             ' Only a re-add of this value stands in for its new link.
-                            _reset = _reset OrElse _localAgency = tmpClinicOrg.Cln_ID.ToString
+                            _reset = _reset OrElse _clinicID = tmpClinicOrg.Cln_ID.ToString
                         End If
                         X -= 1
                     End While
@@ -538,7 +538,7 @@ Public Class Organizations
                     If Not _reset Then
                         tmpClinicOrg = New cClinicOrganization(True)
                         ' Throws if the selected value is not a valid Guid string.
-                        tmpClinicOrg.Cln_ID = New Guid(_localAgency)
+                        tmpClinicOrg.Cln_ID = New Guid(_clinicID)
                         ' A new link gets a fresh ID of its own and points at the current
                         ' organization.
                         tmpClinicOrg.Org_ID = CurrentBoundItem.ID
@@ -560,8 +560,8 @@ Public Class Organizations
                     tmpClinicOrg = CurrentBoundItem.cClinicOrganizationList(X)
                     found = False
 
-                    For Each _localAgency As String In treOrganizationClinics.SelectedValues
-                        If _localAgency = tmpClinicOrg.Cln_ID.ToString Then
+                    For Each _clinicID As String In treOrganizationClinics.SelectedValues
+                        If _clinicID = tmpClinicOrg.Cln_ID.ToString Then
                             found = True
                         End If
                     Next
