@@ -38,7 +38,7 @@ Public Class Organizations
         Me.baseNavigatorUserControl.cboNavigator.Size = sz
 
         'Set this View as Top Level False
-        CType(Me, Form).TopLevel = False
+        Me.TopLevel = False
     End Sub
 
 #End Region
@@ -407,7 +407,7 @@ Public Class Organizations
         _deactivationAllowed = True
 
         Dim newOrganization As cOrganization = _presenter.CreateOrganization   ' new organization's defaults
-        e.NewObject = CType(newOrganization, cOrganization)
+        e.NewObject = newOrganization
         ' With Show All unchecked, the new record is also appended to
         ' _presenter.Data.cOrganizationList. With Show All checked, it is not.
         If chkShowAll.Checked = False Then _presenter.Data.cOrganizationList.Add(newOrganization)
@@ -493,7 +493,7 @@ Public Class Organizations
 
             Dim _reset As Boolean
             Dim found As Boolean
-            Dim tmpClinicOrg As cClinicOrganization = New cClinicOrganization
+            Dim tmpClinicOrg As cClinicOrganization
 
             'first check for additions
             For Each _clinicID As String In treOrganizationClinics.SelectedValues
@@ -509,8 +509,7 @@ Public Class Organizations
 
                 If Not found Then
                     'check if record was deleted and then checked again - we don't allow duplicates!
-                    Dim X As Integer = 0
-                    X = CurrentBoundItem.cClinicOrganizationDeletedList.Count - 1
+                    Dim X As Integer = CurrentBoundItem.cClinicOrganizationDeletedList.Count - 1
                     ' Walks the deleted list from the end because matching entries are removed
                     ' from it inside the loop, and removing behind the index does not skip
                     ' unvisited items.
@@ -551,7 +550,6 @@ Public Class Organizations
             'Now check for deletes from backend like clinics deleted
             If Not treOrganizationClinics.DataSource Is Nothing Then
                 Dim treeSource As Infrastructure.Interface.BusinessEntities.ClientList(Of TALMEBEX.LAClinicCountiesController.Interface.BusinessEntities.cLocalAgency) = CType(treOrganizationClinics.DataSource, Infrastructure.Interface.BusinessEntities.ClientList(Of TALMEBEX.LAClinicCountiesController.Interface.BusinessEntities.cLocalAgency))
-                Dim _tmpLA As New Hashtable
 
                 ' Walks backwards for the same reason: links may be removed from this list while
                 ' it is being scanned.
@@ -606,8 +604,7 @@ Public Class Organizations
             ' The Deactivate binding uses the default OnValidation update mode. Writing here
             ' pushes the new checked state into the record at once, rather than when the box loses
             ' focus.
-            Dim b As Binding = chkDeactivate.DataBindings(0)
-            b.WriteValue()
+            chkDeactivate.DataBindings(0).WriteValue()
             If chkDeactivate.Checked Then
                 RemoveClinics()
                 MakeReadOnly(True)
@@ -623,9 +620,8 @@ Public Class Organizations
     End Sub
 
     Private Sub RemoveClinics()
-        Dim tmpClinicOrg As cClinicOrganization = New cClinicOrganization
-        Dim X As Integer = 0
-        X = CurrentBoundItem.cClinicOrganizationList.Count - 1
+        Dim tmpClinicOrg As cClinicOrganization
+        Dim X As Integer = CurrentBoundItem.cClinicOrganizationList.Count - 1
         ' Runs from the end because each pass removes the item at the current index. Links are
         ' moved to the deleted list rather than dropped.
         While X >= 0
@@ -730,7 +726,7 @@ Public Class Organizations
         Set(ByVal value As OrganizationsPresenter)
             _presenter = value
             ' The presenter must be injected before OnLoad, which calls it directly.
-            _presenter.View = CType(Me, IOrganizations)
+            _presenter.View = Me
         End Set
     End Property
 

@@ -140,16 +140,12 @@ Public Class OrganizationsPresenter
         Return unitAccess
     End Function
     Public Function GetUpdateAccessLevel(ByVal viewName As String) As Level
-        Dim accessLevel As Level
         Dim securityService As ISecurityService = WorkItem.Services.Get(Of ISecurityService)(True)
-        accessLevel = securityService.GetUpdatePermissionLevel(viewName)
-        Return accessLevel
+        Return securityService.GetUpdatePermissionLevel(viewName)
     End Function
     Public Function GetViewAccessLevel(ByVal viewName As String) As Level
-        Dim accessLevel As Level
         Dim securityService As ISecurityService = WorkItem.Services.Get(Of ISecurityService)(True)
-        accessLevel = securityService.GetViewPermissionLevel(viewName)
-        Return accessLevel
+        Return securityService.GetViewPermissionLevel(viewName)
     End Function
     ''' <summary>
     ''' Moves bs to the item whose idName property equals id. idName must name a public instance
@@ -500,9 +496,7 @@ Public Class OrganizationsPresenter
     End Function
 
     Public Function CreateOrganization() As cOrganization
-        Dim defaultAreaCode As String
-        defaultAreaCode = Me.GetDefaultAreaCode()
-        Return New cOrganization(True, defaultAreaCode)
+        Return New cOrganization(True, Me.GetDefaultAreaCode())
     End Function
 
     Public Function Validate(ByVal item As cOrganization) As Boolean
