@@ -624,21 +624,18 @@ Protected Function CheckAndSave() As Boolean
             'Take appropriate action based on the result of the dialog.
 
             Select Case result
-                ' DialogResult is compared with MsgBoxResult members here; the two
-                ' enumerations share the same numeric values for Yes, No and Cancel, so the
-                ' cases match.
-                Case MsgBoxResult.Yes
+                Case DialogResult.Yes
                     'Perform a save operation, which performs validations.
                     saveSuccessful = Me.Save()  'Returns value based on success
-                Case MsgBoxResult.No
+                Case DialogResult.No
                     'Update the status to true. Make the presenter close
                     saveSuccessful = True
-                Case MsgBoxResult.Cancel
+                Case DialogResult.Cancel
                     ''We don't want to save and we don't want to exit either
                     saveSuccessful = False
                 ' The dialog offers only Yes, No and Cancel. Any other result leaves
                 ' saveSuccessful True, so the view would close.
-                Case MsgBoxResult.Abort, MsgBoxResult.Ignore, MsgBoxResult.Retry
+                Case DialogResult.Abort, DialogResult.Ignore, DialogResult.Retry
                     'Never happens
 
             End Select
